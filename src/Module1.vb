@@ -22,7 +22,7 @@ Module Module1
     ' testi dell'interfaccia nella lingua scelta
     Public TXT_LB(27) As String
 
-    Public SerialPort1 As New IO.Ports.SerialPort
+    Public SerialPort1 As New PortaSeriale
 
     ''' <summary>
     ''' Fills TXT_LB in the language held in Language; a code outside the seven gives Italian.
@@ -124,3 +124,19 @@ Module Module1
     End Sub
 
 End Module
+
+''' <summary>
+''' The serial port, whose ReadExisting returns at once when nothing has arrived, as it does on the
+''' .NET Framework: Mono's waits for the next byte, or forever with an infinite ReadTimeout.
+''' </summary>
+Public Class PortaSeriale
+    Inherits IO.Ports.SerialPort
+
+    Public Shadows Function ReadExisting() As String
+        If BytesToRead = 0 Then
+            Return ""
+        End If
+        Return MyBase.ReadExisting()
+    End Function
+
+End Class

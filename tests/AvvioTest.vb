@@ -10,13 +10,14 @@ Public Class AvvioTest
     ' ports, and writes End.tmp beside the program when it closes.
     <Test>
     Public Sub LaFinestraSiApreSecondoLArgomento()
-        Dim finestra = Avvia("COM3;57600;ENG")
+        Dim finestra = Avvia("/dev/ttyUSB80;57600;ENG")
         Dim fine = Global.Firmware_Loader.My.MyProject.Application.Info.DirectoryPath & "\End.tmp"
 
         Assert.AreEqual("Firmware Loader [" & GetType(Form1).Assembly.GetName().Version.ToString() & "]  [Y-modem]", finestra.Text)
         Assert.AreEqual("Select the firmware file and send it", finestra.Label1.Text)
         Assert.AreEqual("57600", finestra.ComboBox2.Text)
         Assert.AreEqual(IO.Ports.SerialPort.GetPortNames(), finestra.ComboBox1.Items)
+        Assert.AreEqual("/dev/ttyUSB80", finestra.ComboBox1.Text)
         Assert.IsFalse(IO.File.Exists(fine))
         finestra.Close()
         Assert.IsTrue(IO.File.Exists(fine))
