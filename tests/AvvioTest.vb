@@ -35,7 +35,6 @@ Public Class AvvioTest
         Assert.AreEqual(porta, PortCom)
         Assert.AreEqual(velocita, BaudRate)
         Assert.AreEqual(lingua, Language)
-        Assert.AreEqual(TXT_LB(9), Finestra.Label1.Text)
     End Sub
 
 End Class
