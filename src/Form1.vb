@@ -64,7 +64,7 @@ Public Class Form1
         Else
             e.Cancel = False
             ' metto un file di esito positivo di trasferimento
-            System.IO.File.Create(My.Application.Info.DirectoryPath & "\End.tmp")
+            System.IO.File.Create(My.Application.Info.DirectoryPath & "\End.tmp").Close()
         End If
     End Sub
     Public ReadOnly Property ComponentVersion() As String
@@ -159,9 +159,6 @@ Public Class Form1
         ComboBox2.Items.Add("921600")
 
         GetSerialPortNames()
-        ' solo per debug
-        DeltaLog9 = True
-        '
         If DeltaLog9 = True Then
             ProgressBar2.Visible = False
             Label1.Text = TXT_LB(0)
@@ -376,7 +373,15 @@ Uscita:
         InizioTrasmettoFile = True
 
         ' The whole file is held in memory, and its byte count becomes the progress range.
-        fileReader = My.Computer.FileSystem.ReadAllBytes(strFileName)
+        Try
+            fileReader = My.Computer.FileSystem.ReadAllBytes(strFileName)
+        Catch ex As Exception
+            ' a file that can't be read ends like a failed transfer
+            InizioTrasmettoFile = False
+            TextBox1.Text = TXT_LB(5)
+            Button4.Enabled = True
+            Exit Sub
+        End Try
         lunghezza_fileReader = fileReader.Length
         ProgressBar1.Minimum = 0
 
@@ -430,8 +435,8 @@ Uscita:
 
         ' se lo strumento è già in stato di attesa, evito la fase di inserimento password
         SerialPort1.DiscardInBuffer()
-        ' An infinite timeout, so ReadTo below waits until an "r" arrives.
-        SerialPort1.ReadTimeout = -1
+        ' ReadTo below gives up when no "r" arrives within 7 seconds.
+        SerialPort1.ReadTimeout = 7000
 
         ' Gives the instrument 500 ms to send whatever it is already emitting.
         Threading.Thread.Sleep(500)
@@ -449,7 +454,13 @@ Uscita:
             Threading.Thread.Sleep(50)
             SerialPort1.Write("######")
             Threading.Thread.Sleep(50)
-            vRisposta = SerialPort1.ReadTo("r")
+            Try
+                vRisposta = SerialPort1.ReadTo("r")
+            Catch te As TimeoutException
+                ' lo strumento non risponde
+                MsgBox(TXT_LB(6))
+                Exit Sub
+            End Try
             SerialPort1.ReadExisting()
 
             SerialPort1.Write("X")

@@ -23,12 +23,13 @@ Public Class AvvioTest
         Assert.IsTrue(IO.File.Exists(fine))
     End Sub
 
-    ' LeggiSetup's rules on the argument "port;speed;language".
-    <TestCase(Nothing, "COM1", 115200, "ITA")>
-    <TestCase("COM3;9600", "COM1", 115200, "ITA")>
-    <TestCase(";9600;ENG", "COM1", 115200, "ITA")>
+    ' LeggiSetup's rules on the argument "port;speed;language"; the defaults start the window as
+    ' host, at 38400.
+    <TestCase(Nothing, "COM1", 38400, "ITA")>
+    <TestCase("COM3;9600", "COM1", 38400, "ITA")>
+    <TestCase(";9600;ENG", "COM1", 38400, "ITA")>
     <TestCase("COM3;fast;ENG", "COM3", 115200, "ENG")>
-    <TestCase("COM3;9600;XXX", "COM1", 115200, "ITA")>
+    <TestCase("COM3;9600;XXX", "COM1", 38400, "ITA")>
     Public Sub LArgomentoDecidePortaVelocitaELingua(argomento As String, porta As String, velocita As Integer, lingua As String)
         Avvia(argomento)
 

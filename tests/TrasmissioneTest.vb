@@ -57,4 +57,38 @@ Public Class TrasmissioneTest
         Assert.IsFalse(InizioTrasmettoFile)
     End Sub
 
+    ' A file that can no longer be read when Send is pressed fails the same way.
+    <Test>
+    Public Sub UnFileIlleggibileFallisce()
+        Avvia("/dev/ttyUSB81;115200;ENG")
+        strFileName = IO.Path.Combine(Strumenti.Ricevuti, "assente.bin")
+        Finestra.Button4.Enabled = True
+        Finestra.Button4.PerformClick()
+
+        Assert.AreEqual(TXT_LB(5), Finestra.TextBox1.Text)
+        Assert.IsFalse(InizioTrasmettoFile)
+    End Sub
+
+    ' An instrument that is off never answers the password: Send gives up with a message rather
+    ' than waiting for ever (after 20 s the port goes away, so that a wait for ever fails).
+    <Test>
+    Public Sub UnoStrumentoSpentoNonBloccaLaFinestra()
+        Dim messaggi = 0
+        Dim chiudi As New Timer With {.Interval = 200, .Enabled = True}
+
+        AddHandler chiudi.Tick, Sub()
+                                    Dim messaggio = Application.OpenForms.OfType(Of Form).FirstOrDefault(Function(f) f IsNot Finestra)
+                                    If messaggio IsNot Nothing Then
+                                        messaggi += 1
+                                        messaggio.Close()
+                                    End If
+                                End Sub
+        Using New Threading.Timer(Sub() Strumenti.Spento.Kill(), Nothing, 20000, -1)
+            Invia("/dev/ttyUSB82", 100)
+        End Using
+        chiudi.Dispose()
+
+        Assert.AreEqual(1, messaggi)
+    End Sub
+
 End Class
