@@ -1,7 +1,5 @@
 Public Class Form1
 
-    Private valReturn As Boolean
-
     Private Sub CaricoDefault()
         DeltaLog9 = False
         BaudRate01 = 7
@@ -95,8 +93,6 @@ Public Class Form1
             DeltaLog9 = False
         End Try
 
-
-        Dim path As String = System.IO.Directory.GetCurrentDirectory
 
         InizioTrasmettoFile = False
         Call LeggiSetup()                   ' legge le informazioni necessarie 
@@ -239,15 +235,10 @@ Uscita:
     End Function
 
     Private Sub Button1_Click(ByVal sender As System.Object, e As System.EventArgs) Handles Button1.Click
-        Dim j As Integer
-
-        j = 0
-
     End Sub
     Private Sub VerificaStrumento()
         Dim aRet(14) As Byte
         Dim j As Integer
-        Dim i As Integer
 
         If xOpen() = False Then
             Exit Sub
@@ -480,7 +471,6 @@ Uscita:
                 MsgBox(te.ToString)
                 Exit Sub
             End Try
-            valReturn = False
 
             Call TrasmettoFile()
 
