@@ -271,9 +271,8 @@ Uscita:
 
 
         For j = 0 To 14
-            ' 21 is the ASCII NAK byte. A 0 marks a read that timed out, and any other byte stops
-            ' the check.
-            If aRet(j) <> 21 Then
+            ' A 0 marks a read that timed out, and any byte other than NAK stops the check.
+            If aRet(j) <> NAK Then
                 If aRet(j) <> 0 Then
                     MsgBox(TXT_LB(6))
                     If SerialPort1.IsOpen Then

@@ -5,7 +5,7 @@ Module Ymodem
     Private Const STX As Byte = 2
     Private Const EOT As Byte = 4
     Private Const ACK As Byte = 6
-    Private Const NAK As Byte = 21
+    Friend Const NAK As Byte = 21
     Private Const CAN As Byte = 24
     Private Const RICHIESTA_CRC As Byte = 67        ' "C"
     ' quante volte un blocco rifiutato con NAK viene rispedito

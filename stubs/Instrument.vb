@@ -62,10 +62,10 @@ Module Instrument
         Dim testo = ""
 
         Do Until testo.EndsWith("######")
-            testo &= ChrW(LeggiByte(-1))
+            testo &= ChrW(LeggiByte(IO.Ports.SerialPort.InfiniteTimeout))
         Loop
         porta.Write("ready" & vbCrLf)
-        Do Until LeggiByte(-1) = AscW("X")
+        Do Until LeggiByte(IO.Ports.SerialPort.InfiniteTimeout) = AscW("X")
         Loop
     End Sub
 

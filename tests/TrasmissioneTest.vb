@@ -83,7 +83,7 @@ Public Class TrasmissioneTest
                                         messaggio.Close()
                                     End If
                                 End Sub
-        Using New Threading.Timer(Sub() Strumenti.Spento.Kill(), Nothing, 20000, -1)
+        Using New Threading.Timer(Sub() Strumenti.Spento.Kill(), Nothing, 20000, Threading.Timeout.Infinite)
             Invia("/dev/ttyUSB82", 100)
         End Using
         chiudi.Dispose()
